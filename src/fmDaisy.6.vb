@@ -1,0 +1,294 @@
+Imports System.IO
+
+Partial Public Class fmDaisy
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' Asks for a department, then reads a copy of Full.xls and fills a copy of the report template
+    ''' with each member's first and latest readings and summary figures.
+    ''' </summary>
+    Private Sub bnDept_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bnDept.Click
+
+        Dim DeptSearch As String = InputBox("Enter the Dept. name:", "Report Generation")
+
+
+        ' InputBox returns an empty string on Cancel or blank input, so nothing is created in that
+        ' case.
+        If DeptSearch.Length > 0 Then
+
+            ' Upper-cased so the department match below is case-insensitive; the upper-cased text
+            ' also goes into the file name and the report header.
+            DeptSearch = DeptSearch.ToUpper
+
+            Dim AllLines As Integer
+            Dim PrevLines As Integer
+            Dim DeptLines, MeasureLines, MeasureCount As Integer
+            Dim Person(-1) As Personal
+            Dim Measure(-1) As Measurement
+            Dim i, t, u As Integer
+            Dim ExcSht As Object
+            Dim AllTotHt, AllTotWt, AllTotBMI, PrevTotHt, PrevTotWt, PrevTotBMI, targetval, FullTotTarget, PrevTotTarget, FullTotHt, FullTotWt, FullTotBMI As Single
+            Dim ValidData As Boolean
+            Dim ValidName As Boolean
+            Dim IndividualPerson As Personal
+            Dim IndividualMeasure As Measurement
+            Dim PrevFile, DestFile As String
+            Dim PrevReport, AllReport As Integer
+            Dim ValidRows As Integer
+
+            PrevFile = My.Application.Info.DirectoryPath & "\" & "Pre Full Report.xls"
+            ' One file per department per day; an existing one from the same day is deleted and
+            ' rebuilt.
+            DestFile = My.Application.Info.DirectoryPath & "\" & DeptSearch & " Report " & DateString & ".xls"
+
+            If IO.File.Exists(PrevFile) Then IO.File.Delete(PrevFile)
+            If IO.File.Exists(DestFile) Then IO.File.Delete(DestFile)
+
+            ' All reading is done on this copy, so Full.xls itself is never opened here.
+            File.Copy(My.Application.Info.DirectoryPath & "\Full.xls", PrevFile)
+
+            ' The IsWHO flag only chooses which template the report is built on.
+            If IsWHO Then
+                File.Copy(My.Application.Info.DirectoryPath & "\Templates\Full Report.xls", DestFile)
+            Else
+                File.Copy(My.Application.Info.DirectoryPath & "\Templates\Full Report S.xls", DestFile)
+            End If
+
+
+            MeasureLines = 0
+
+            Me.Cursor = Cursors.WaitCursor
+            PrevFile = My.Application.Info.DirectoryPath & "\" & "Pre Full Report.xls"
+
+            If IO.File.Exists(PrevFile) Then IO.File.Delete(PrevFile)
+            File.Copy(My.Application.Info.DirectoryPath & "\Full.xls", PrevFile)
+
+            ExcSht = CreateObject("Excel.Application")
+            ExcSht.Workbooks.Open(PrevFile)
+            AllLines = ExcSht.worksheets("Personal Particulars").usedrange.rows.count
+            PrevLines = AllLines - 1
+
+            ValidRows = 0
+
+            For PrevReport = 0 To PrevLines
+
+
+                IndividualPerson = New Personal
+                IndividualPerson.DeptName = ExcSht.worksheets("Personal Particulars").cells(PrevReport + 1, 1).value
+                IndividualPerson.IDNum = ExcSht.Worksheets("Personal Particulars").Cells(PrevReport + 1, 2).value
+                IndividualPerson.PersonalName = ExcSht.Worksheets("Personal Particulars").Cells(PrevReport + 1, 3).value
+
+
+                If IndividualPerson.DeptName.ToUpper = DeptSearch Then
+
+                    ' Person grows by one slot per match, so ValidRows ends as the number of
+                    ' department members.
+                    ReDim Preserve Person(ValidRows)
+                    Person(ValidRows) = IndividualPerson
+                    ValidRows = ValidRows + 1
+
+                End If
+
+            Next
+
+            DeptLines = ValidRows
+
+            '---Get data from Measurement---
+
+            AllLines = ExcSht.worksheets("All").usedrange.rows.count
+            ' Data on "All" starts at row 2, so index 0..MeasureLines maps to rows 2..row count.
+            ' For example, 10 used rows give indices 0..8, which are rows 2..10.
+            MeasureLines = AllLines - 2
+
+            '---Loop through all entries in Measurement---
+
+            For PrevReport = 0 To MeasureLines
+
+                IndividualMeasure = New Measurement
+                IndividualMeasure.IDNum = ExcSht.Worksheets("All").Cells(PrevReport + 2, 1).value
+
+                ' Only rows whose ID belongs to a department member are kept, in sheet order; the
+                ' first and latest readings below rely on that order.
+                For ValidRows = 0 To DeptLines - 1
+
+                    If IndividualMeasure.IDNum = Person(ValidRows).IDNum Then
+                        ''Retrieve user measurement data if found in Personal Particulars
+                        IndividualMeasure.UserHt = ExcSht.Worksheets("All").Cells(PrevReport + 2, 2).value
+                        IndividualMeasure.UserWt = ExcSht.Worksheets("All").Cells(PrevReport + 2, 3).value
+                        IndividualMeasure.UserBMI = ExcSht.Worksheets("All").Cells(PrevReport + 2, 4).value
+                        IndividualMeasure.UserStatus = ExcSht.Worksheets("All").Cells(PrevReport + 2, 5).value
+                        IndividualMeasure.UserRange = ExcSht.Worksheets("All").Cells(PrevReport + 2, 6).value
+                        IndividualMeasure.UserTarget = ExcSht.Worksheets("All").Cells(PrevReport + 2, 7).value
+                        IndividualMeasure.MeasurementDate = ExcSht.Worksheets("All").Cells(PrevReport + 2, 8).value
+
+                        ReDim Preserve Measure(MeasureCount)
+                        Measure(MeasureCount) = IndividualMeasure
+                        MeasureCount = MeasureCount + 1
+
+                    End If
+
+                Next ValidRows
+
+            Next PrevReport
+
+            ExcSht.Workbooks(1).Close()
+            ExcSht.Quit()
+
+            '---Open up the Full Report.xls---
+
+            ExcSht.Workbooks.Open(DestFile)
+
+            ExcSht.Worksheets("Report").Cells(1, 2) = My.Settings.OrgName
+            ExcSht.Worksheets("Report").Cells(2, 2) = Now.Date
+            ExcSht.Worksheets("Report").Cells(1, 4) = "Department"
+            ExcSht.Worksheets("Report").Cells(1, 5) = DeptSearch
+
+            '---To update the Full Report.xls with the most recent Measurement---
+
+            For PrevReport = 0 To Measure.Count - 1
+
+                ' ValidData is set when this ID already occurred earlier in Measure, so each
+                ' person is written once, at their first reading.
+                ValidData = False
+
+                For u = 0 To PrevReport - 1
+
+                    If Measure(u).IDNum = Measure(PrevReport).IDNum Then
+                        ValidData = True
+                        Exit For
+                    End If
+
+                Next
+
+                If Not ValidData Then
+
+                    ' AllReport counts people written; their row is AllReport + 1 because row 1 of
+                    ' "Full Records" is a header.
+                    AllReport = AllReport + 1
+                    ValidName = False
+
+                    For i = 0 To PrevLines - 1
+                        If Person(i).IDNum = Measure(PrevReport).IDNum Then
+                            ValidName = True
+                            Exit For
+                        End If
+
+                    Next
+
+                    ' Falls back to the ID when no name is found for it.
+                    If ValidName Then
+
+                        ExcSht.Worksheets("Full Records").Cells(AllReport + 1, 1) = Person(i).PersonalName
+
+                    Else
+
+                        ExcSht.Worksheets("Full Records").Cells(AllReport + 1, 1) = Measure(PrevReport).IDNum
+
+                    End If
+
+                    ExcSht.Worksheets("Full Records").Cells(AllReport + 1, 2) = Measure(PrevReport).MeasurementDate
+                    ExcSht.Worksheets("Full Records").Cells(AllReport + 1, 3) = Measure(PrevReport).UserHt
+                    ExcSht.Worksheets("Full Records").Cells(AllReport + 1, 4) = Measure(PrevReport).UserWt
+                    ExcSht.Worksheets("Full Records").Cells(AllReport + 1, 5) = Measure(PrevReport).UserBMI
+
+
+                    ' Scans Measure from the end, so the first match is the person's latest
+                    ' reading. With a single reading it is the same row as the first.
+                    For t = 0 To Measure.Count - 1
+
+                        If Measure(Measure.Count - 1 - t).IDNum = Measure(PrevReport).IDNum Then
+
+                            ExcSht.Worksheets("Full Records").Cells(AllReport + 1, 6) = Measure(Measure.Count - 1 - t).MeasurementDate
+                            ExcSht.Worksheets("Full Records").Cells(AllReport + 1, 7) = Measure(Measure.Count - 1 - t).UserHt
+                            ExcSht.Worksheets("Full Records").Cells(AllReport + 1, 8) = Measure(Measure.Count - 1 - t).UserWt
+                            ExcSht.Worksheets("Full Records").Cells(AllReport + 1, 9) = Measure(Measure.Count - 1 - t).UserBMI
+                            ExcSht.Worksheets("Full Records").Cells(AllReport + 1, 10) = Measure(Measure.Count - 1 - t).UserStatus
+                            ExcSht.Worksheets("Full Records").Cells(AllReport + 1, 11) = Measure(Measure.Count - 1 - t).UserRange
+
+                            ' The target is written only when it parses as a number; otherwise the
+                            ' cell stays empty.
+                            If Single.TryParse(Measure(Measure.Count - 1 - t).UserTarget, targetval) Then
+
+                                ExcSht.Worksheets("Full Records").Cells(AllReport + 1, 12) = Format(targetval, "0.0")
+
+                            End If
+
+                            ' Change is latest minus first weight. For example, 80.0 then 76.5
+                            ' gives -3.5. A zero change leaves the cell blank.
+                            If (Measure(Measure.Count - 1 - t).UserWt - Measure(PrevReport).UserWt) <> 0 Then
+
+                                ExcSht.Worksheets("Full Records").Cells(AllReport + 1, 13) = Format(Measure(Measure.Count - 1 - t).UserWt - Measure(PrevReport).UserWt, "0.0")
+
+                            End If
+
+                            Exit For
+
+                        End If
+
+                    Next t
+
+                End If
+
+            Next
+
+            ' Maximums start at 0 and minimums at 1000, so a reading above 1000 never becomes a
+            ' minimum.
+            AllTotHt = 0 : PrevTotHt = 1000 : AllTotWt = 0 : PrevTotWt = 1000 : AllTotBMI = 0 : PrevTotBMI = 1000 : FullTotTarget = 0 : PrevTotTarget = 1000 : FullTotHt = 0 : FullTotWt = 0 : FullTotBMI = 0
+
+            ' Figures are read back from the rows just written: columns 7–9 hold the latest
+            ' height, weight and BMI, and column 13 holds the weight change.
+            For PrevReport = 1 To AllReport
+
+                FullTotHt = FullTotHt + ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 7).value
+                FullTotWt = FullTotWt + ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 8).value
+                FullTotBMI = FullTotBMI + ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 9).value
+
+                If PrevTotHt > ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 7).value Then PrevTotHt = ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 7).value
+                If ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 7).value > AllTotHt Then AllTotHt = ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 7).value
+                If PrevTotWt > ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 8).value Then PrevTotWt = ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 8).value
+                If ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 8).value > AllTotWt Then AllTotWt = ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 8).value
+                If PrevTotBMI > ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 9).value Then PrevTotBMI = ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 9).value
+                If ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 9).value > AllTotBMI Then AllTotBMI = ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 9).value
+                If PrevTotTarget > ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 13).value Then PrevTotTarget = ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 13).value
+                If ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 13).value > FullTotTarget Then FullTotTarget = ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 13).value
+
+            Next PrevReport
+
+            ' The letters in the format are copied literally. For example, 1.756 shows as "1.76m".
+            ExcSht.Worksheets("Report").Cells(6, 2) = AllTotHt.ToString("0.00m")
+            ExcSht.Worksheets("Report").Cells(6, 4) = PrevTotHt.ToString("0.00m")
+            ExcSht.Worksheets("Report").Cells(6, 6) = Format(FullTotHt / AllReport, "0.00") & "m"
+
+            ExcSht.Worksheets("Report").Cells(7, 2) = AllTotWt.ToString("0.0kg")
+            ExcSht.Worksheets("Report").Cells(7, 4) = PrevTotWt.ToString("0.0kg")
+            ExcSht.Worksheets("Report").Cells(7, 6) = Format(FullTotWt / AllReport, "0.0") & "kg"
+
+            ExcSht.Worksheets("Report").Cells(8, 2) = AllTotBMI.ToString("0.00")
+            ExcSht.Worksheets("Report").Cells(8, 4) = PrevTotBMI.ToString("0.00")
+            ExcSht.Worksheets("Report").Cells(8, 6) = Format(FullTotBMI / AllReport, "0.00")
+
+            ' Row 10 holds the largest weight change and row 11 the smallest.
+            ExcSht.Worksheets("Report").Cells(10, 2) = FullTotTarget.ToString("0.0kg")
+            ExcSht.Worksheets("Report").Cells(11, 2) = PrevTotTarget.ToString("0.0kg")
+
+
+            ' Saves into DestFile; the working copy PrevFile is removed afterwards.
+            ExcSht.Workbooks(1).Save()
+            ExcSht.Workbooks(1).Close()
+            ExcSht.Quit()
+            ExcSht = Nothing
+
+            IO.File.Delete(PrevFile)
+
+            pbReport.Visible = False
+
+            MsgBox("Report stored as " & DestFile, MsgBoxStyle.Information, "Report Generated")
+
+            Me.Cursor = Cursors.Arrow
+
+        End If
+
+    End Sub
+
+
+End Class
