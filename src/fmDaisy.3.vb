@@ -68,13 +68,12 @@ Partial Public Class fmDaisy
             ' clauses on every hide.
             menuItem1 = New MenuItem
             menuItem2 = New MenuItem
-            mnu.MenuItems.AddRange(New MenuItem() {menuItem1})
+            ' menuItem2 is added first, so Restore is listed above Exit.
             mnu.MenuItems.AddRange(New MenuItem() {menuItem2})
+            mnu.MenuItems.AddRange(New MenuItem() {menuItem1})
             'Add some text to the items on the menu. 
-            menuItem1.Index = 0
+            menuItem1.Index = 1
             menuItem1.Text = "Exit"
-            ' Setting menuItem2 to index 0 moves it ahead of menuItem1, so Restore is listed above
-            ' Exit.
             menuItem2.Index = 0
             menuItem2.Text = "Restore"
             'assign the menu to the tray icon 
