@@ -75,7 +75,7 @@ Partial Public Class fmDaisy
             Next
             PerData = xlApp.worksheets("Personal Particulars").usedrange.rows.count
             ReDim PerReportRec(PerData - 1)
-            UserNamesNum = PerData - 2
+            UserNamesNum = PerData - 1
             pbReport.Minimum = 0
             pbReport.Maximum = UserNamesNum
             For i = 0 To UserNamesNum
@@ -99,14 +99,14 @@ Partial Public Class fmDaisy
             RecCounter = 0
             pbReport.Minimum = 0
             pbReport.Maximum = UserNums
-            For i = 1 To UserNums
+            For i = 0 To UserNums
                 pbReport.Value = i
 
                 NextRec = False
 
                 ' Only the first index of each ID writes a report row, so RecCounter ends up as
-                ' the number of distinct IDs reached by this loop.
-                For p = 1 To i - 1
+                ' the number of distinct IDs.
+                For p = 0 To i - 1
                     If FullReportRec(p).IDNum = FullReportRec(i).IDNum Then
                         NextRec = True
                         Exit For
@@ -143,7 +143,7 @@ Partial Public Class fmDaisy
                     xlApp.Worksheets("Full Records").Cells(RecCounter + 1, 5).Value = FullReportRec(i).UserBMI
 
 
-                    For j = 0 To UserNums - 1
+                    For j = 0 To UserNums
 
                         ' Scanning from the end means the first match is the highest index with
                         ' this ID, which is taken as the latest measurement. For an ID that

@@ -1,18 +1,5 @@
 Public Class FormTests
 
-    Private Shared Sub Raise(ByVal c As Control, ByVal name As String)
-        GetType(Control).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, New Object() {EventArgs.Empty})
-    End Sub
-
-    Private Shared Function StartForm() As Daisy.fmDaisy
-        Dim app As Object = Daisy.My.MyProject.Application
-        GetType(ApplicationServices.ApplicationBase).GetField("m_AssemblyInfo", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(app, New ApplicationServices.AssemblyInfo(GetType(Daisy.fmDaisy).Assembly))
-        Dim f As New Daisy.fmDaisy
-        f.Show()
-        Application.DoEvents()
-        Return f
-    End Function
-
     <Fact>
     Public Sub StartLoadsSettingsAndConfigTabRestoresThem()
         Daisy.My.Settings.PortName = 0
