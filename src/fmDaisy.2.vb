@@ -204,7 +204,8 @@ Partial Public Class fmDaisy
     End Try
   End Sub
 
-  Private Sub tabConfig_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabConfig.Enter
+  Private Sub tabConfig_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabCtrl.Selected
+    If tabCtrl.SelectedTab IsNot tabConfig Then Exit Sub
     Try
       If sp1.IsOpen Then sp1.Close()
       tbComPort.Text = CStr(My.Settings.PortName)

@@ -12,7 +12,7 @@ Public Class FormTests
         Assert.True(f.rdSGP.Checked)
         f.tbOrganisation.Text = "Other"
         f.rdWHO.Checked = True
-        Raise(f.tabConfig, "OnEnter")
+        f.tabCtrl.SelectedIndex = 1
         Assert.Equal("Acme", f.tbOrganisation.Text)
         Assert.True(f.rdSGP.Checked)
         f.Close()
