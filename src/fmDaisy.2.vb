@@ -233,6 +233,20 @@ Partial Public Class fmDaisy
     tabCtrl.SelectTab(0)
   End Sub
 
+  Private Sub bnDetect_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles bnDetect.Click
+    Dim intPort As Integer
+    For Each strPort As String In System.IO.Ports.SerialPort.GetPortNames()
+      If strPort.StartsWith("COM") AndAlso Integer.TryParse(strPort.Substring(3), intPort) Then
+        PortReady = False
+        Call VerifyPort(intPort)
+        If PortReady Then
+          tbComPort.Text = intPort.ToString
+          Exit For
+        End If
+      End If
+    Next
+  End Sub
+
 
 #End Region
 

@@ -6,6 +6,7 @@ Module Ui
 
     ''' <summary>Starts the form as My.Application does, with My.Application's folder beside Daisy.exe.</summary>
     Public Function StartForm() As Daisy.fmDaisy
+        answering?.Stop()
         Dim app As Object = Daisy.My.MyProject.Application
         GetType(ApplicationServices.ApplicationBase).GetField("m_AssemblyInfo", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(app, New ApplicationServices.AssemblyInfo(GetType(Daisy.fmDaisy).Assembly))
         Dim f As New Daisy.fmDaisy
