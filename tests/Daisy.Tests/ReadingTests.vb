@@ -100,4 +100,20 @@ Public Class ReadingTests
         End Try
     End Sub
 
+    <Theory>
+    <InlineData(True, "47.0", "18.4", "Underweight", 0.4F)>
+    <InlineData(True, "47.4", "18.5", "Normal", 0F)>
+    <InlineData(True, "64.0", "25.0", "Overweight", 0F)>
+    <InlineData(True, "76.8", "30.0", "Obese", -12.8F)>
+    <InlineData(False, "50.0", "19.5", "Low Risk", 0F)>
+    <InlineData(False, "58.9", "23.0", "Moderate Risk", 0F)>
+    <InlineData(False, "70.4", "27.5", "High Risk", -11.5F)>
+    Public Sub StatusAndTargetFollowTheStandardsCutOffs(ByVal who As Boolean, ByVal wt As String, ByVal bmi As String, ByVal status As String, ByVal target As Single)
+        Dim f = Start(0, who)
+        Dim args = New Object() {Record("S7", wt, "1.60", bmi), "", 0F, 0F, 0F, 0F, 0F, "", "", 0F}
+        GetType(Daisy.fmDaisy).GetMethod("GetInfo", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, args)
+        Assert.Equal({status, target, If(who, "47.4 kg - 64 kg", "47.4 kg - 58.9 kg")}, {args(7), args(9), args(8)})
+        f.Close()
+    End Sub
+
 End Class
