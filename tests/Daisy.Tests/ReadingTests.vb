@@ -26,17 +26,11 @@ Public Class ReadingTests
             Dim f = Start(7, True)
             Assert.True(f.sp1.IsOpen)
             Assert.False(f.pbDisconnect.Visible)
-            Dim rows As Integer
-            Using s = IO.File.OpenRead(IO.Path.Combine(Folder, "Full.xls"))
-                rows = New NPOI.HSSF.UserModel.HSSFWorkbook(s).GetSheet("All").LastRowNum
-            End Using
+            Dim rows = Sheet("Full.xls", "All").LastRowNum
             dev.Send(Record("S9", "70.0", "1.60", "27.3"))
             WaitFor(Function() f.lbStatus.Text <> "")
             Assert.Equal({"S9", "70 kg", "1.6 m", "27.3 kg/m²", "47.4 kg - 64 kg", "-6 kg", "Overweight"}, {f.lbID.Text, f.lbWt.Text, f.lbHt.Text, f.lbBMI.Text, f.lbRange.Text, f.lbTarget.Text, f.lbStatus.Text})
-            Dim all As ISheet
-            Using s = IO.File.OpenRead(IO.Path.Combine(Folder, "Full.xls"))
-                all = New NPOI.HSSF.UserModel.HSSFWorkbook(s).GetSheet("All")
-            End Using
+            Dim all = Sheet("Full.xls", "All")
             Assert.Equal(rows + 1, all.LastRowNum)
             Dim row = all.GetRow(all.LastRowNum)
             Assert.Equal({"S9", "1.6", "70", "27.3", "Overweight", "47.4 - 64", "-6"}, Enumerable.Range(0, 7).Select(Function(c) If(c = 0 OrElse c = 4 OrElse c = 5, row.GetCell(c).StringCellValue, Math.Round(row.GetCell(c).NumericCellValue, 2).ToString())).ToArray())

@@ -34,13 +34,6 @@ Public Class ReportTests
         End Using
     End Sub
 
-    ''' <summary>A sheet of a workbook beside Daisy.exe, read with NPOI.</summary>
-    Private Shared Function Sheet(ByVal file As String, ByVal name As String) As ISheet
-        Using s = IO.File.OpenRead(IO.Path.Combine(Folder, file))
-            Return New NPOI.HSSF.UserModel.HSSFWorkbook(s).GetSheet(name)
-        End Using
-    End Function
-
     Private Shared Function Cell(ByVal sh As ISheet, ByVal r As Integer, ByVal c As Integer) As Object
         Dim x = sh.GetRow(r - 1)?.GetCell(c - 1)
         If x Is Nothing Then Return Nothing

@@ -40,4 +40,11 @@ Module Ui
         Return seen
     End Function
 
+    ''' <summary>A sheet of a workbook beside Daisy.exe, read with NPOI.</summary>
+    Public Function Sheet(ByVal file As String, ByVal name As String) As NPOI.SS.UserModel.ISheet
+        Using s = IO.File.OpenRead(IO.Path.Combine(Folder, file))
+            Return New NPOI.HSSF.UserModel.HSSFWorkbook(s).GetSheet(name)
+        End Using
+    End Function
+
 End Module
