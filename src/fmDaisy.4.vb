@@ -3,6 +3,7 @@ Option Explicit On
 Partial Public Class fmDaisy
 	Inherits System.Windows.Forms.Form
 	Private Sub bnIndividual_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles bnIndividual.Click
+        Dim excel1, excel2 As Object
 		Try
             Dim strID As String
             strID = InputBox("Enter the ID no.:", "Report Generation")
@@ -11,7 +12,6 @@ Partial Public Class fmDaisy
                 Dim filepath As String
                 Dim templatereport As String
                 Dim intStart As Integer
-                Dim excel1, excel2 As Object
                 Dim row As Integer
                 Dim col As Integer
                 Dim recordCount As Integer
@@ -77,9 +77,9 @@ Partial Public Class fmDaisy
                         excel2.Worksheets("Report").Cells(1, 2) = excel1.Worksheets("Personal Particulars").Cells(row, 3).value
                         excel2.Worksheets("Report").Cells(2, 2) = excel1.Worksheets("Personal Particulars").Cells(row, 1).value
                         excel2.Worksheets("Report").Cells(3, 2) = strID
-                        ' Age is the difference of calendar years only; whether the birthday has
-                        ' passed this year is not considered.
-                        excel2.Worksheets("Report").Cells(4, 2) = Now.Year - Year(CType(excel1.Worksheets("Personal Particulars").Cells(row, 4).value, Date))
+                        ' Age in whole years: one less while this year's birthday is still ahead.
+                        Dim born As Date = CType(excel1.Worksheets("Personal Particulars").Cells(row, 4).value, Date)
+                        excel2.Worksheets("Report").Cells(4, 2) = Now.Year - born.Year - If(born.AddYears(Now.Year - born.Year) > Now.Date, 1, 0)
                         Exit For
                     End If
                 Next row
@@ -181,6 +181,9 @@ Partial Public Class fmDaisy
                 MsgBox("Report stored as " & templatereport, MsgBoxStyle.Information, "Report Generated")
             End If
         Catch ex As Exception
+            If excel1 IsNot Nothing Then excel1.DisplayAlerts = False : excel1.Quit()
+            If excel2 IsNot Nothing Then excel2.DisplayAlerts = False : excel2.Quit()
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Report Generation")
         End Try
 	End Sub
 End Class

@@ -6,6 +6,7 @@ Partial Public Class fmDaisy
 #Region "Models"
 #Region "Export"
     Private Sub bnFull_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bnFull.Click
+        Dim xlApp
         Try
 
             Dim UserNums As Integer
@@ -45,7 +46,6 @@ Partial Public Class fmDaisy
                 File.Copy(My.Application.Info.DirectoryPath & "\Templates\Full Report S.xls", rpt)
             End If
 
-            Dim xlApp
             xlApp = CreateObject("Excel.Application")
             xlApp.Workbooks.Open(xlfile)
             UserData = xlApp.worksheets("All").usedrange.rows.count
@@ -89,7 +89,7 @@ Partial Public Class fmDaisy
             Next
             xlApp.Workbooks(1).Close()
             xlApp.Quit()
-
+            xlApp = CreateObject("Excel.Application")
             xlApp.Workbooks.Open(rpt)
 
             xlApp.Worksheets("Report").Cells(1, 2).Value = My.Settings.OrgName
@@ -174,18 +174,19 @@ Partial Public Class fmDaisy
                     Next
                 End If
             Next
+            If RecCounter = 0 Then Throw New Exception("No readings in Full.xls")
 
             'Summary       
             MinCalorie = 0
             ' Each Max value starts at 1000 and is lowered to the smallest value seen. Each Min
-            ' value starts at 0 and is raised to the largest value seen. A Min result can never go
-            ' below 0, and a Max result can never go above 1000.
+            ' value starts at 0 (the weight change's at -1000) and is raised to the largest value
+            ' seen. A Max result can never go above 1000.
             MaxCalorie = 1000
             MinStatus = 0
             MaxStatus = 1000
             MinRange = 0
             MaxRange = 1000
-            MinTarget = 0
+            MinTarget = -1000
             MaxTarget = 1000
 
             TotalBMI = 0
@@ -215,7 +216,6 @@ Partial Public Class fmDaisy
 
             xlApp.Worksheets("Report").Cells(6, 2).Value = MinCalorie.ToString("0.00m")
             xlApp.Worksheets("Report").Cells(6, 4).Value = MaxCalorie.ToString("0.00m")
-            ' Single division by a zero RecCounter raises no exception.
             xlApp.Worksheets("Report").Cells(6, 6).Value = Format(TotalBMI / RecCounter, "0.00") & "m"
             xlApp.Worksheets("Report").Cells(7, 2).Value = MinStatus.ToString("0.0kg")
             xlApp.Worksheets("Report").Cells(7, 4).Value = MaxStatus.ToString("0.0kg")
@@ -237,9 +237,11 @@ Partial Public Class fmDaisy
 
 
         Catch ex As Exception
-
+            If xlApp IsNot Nothing Then xlApp.DisplayAlerts = False : xlApp.Quit()
+            pbReport.Visible = False
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Report Generation")
         End Try
-        ' The Catch is empty, so the cursor is restored both after success and after any failure.
+        ' The cursor is restored both after success and after any failure.
         Cursor = Cursors.Arrow
     End Sub
 

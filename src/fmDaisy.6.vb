@@ -36,6 +36,7 @@ Partial Public Class fmDaisy
             Dim PrevReport, AllReport As Integer
             Dim ValidRows As Integer
 
+            Try
             PrevFile = My.Application.Info.DirectoryPath & "\" & "Pre Full Report.xls"
             ' One file per department per day; an existing one from the same day is deleted and
             ' rebuilt.
@@ -79,7 +80,7 @@ Partial Public Class fmDaisy
                 IndividualPerson.PersonalName = ExcSht.Worksheets("Personal Particulars").Cells(PrevReport + 1, 3).value
 
 
-                If IndividualPerson.DeptName.ToUpper = DeptSearch Then
+                If IndividualPerson.DeptName?.ToUpper = DeptSearch Then
 
                     ' Person grows by one slot per match, so ValidRows ends as the number of
                     ' department members.
@@ -133,6 +134,7 @@ Partial Public Class fmDaisy
 
             ExcSht.Workbooks(1).Close()
             ExcSht.Quit()
+            ExcSht = CreateObject("Excel.Application")
 
             '---Open up the Full Report.xls---
 
@@ -230,10 +232,11 @@ Partial Public Class fmDaisy
                 End If
 
             Next
+            If AllReport = 0 Then Throw New Exception("No readings for " & DeptSearch)
 
-            ' Maximums start at 0 and minimums at 1000, so a reading above 1000 never becomes a
-            ' minimum.
-            AllTotHt = 0 : PrevTotHt = 1000 : AllTotWt = 0 : PrevTotWt = 1000 : AllTotBMI = 0 : PrevTotBMI = 1000 : FullTotTarget = 0 : PrevTotTarget = 1000 : FullTotHt = 0 : FullTotWt = 0 : FullTotBMI = 0
+            ' Maximums start at 0 (the weight change's at -1000) and minimums at 1000, so a reading
+            ' above 1000 never becomes a minimum.
+            AllTotHt = 0 : PrevTotHt = 1000 : AllTotWt = 0 : PrevTotWt = 1000 : AllTotBMI = 0 : PrevTotBMI = 1000 : FullTotTarget = -1000 : PrevTotTarget = 1000 : FullTotHt = 0 : FullTotWt = 0 : FullTotBMI = 0
 
             ' Figures are read back from the rows just written: columns 7–9 hold the latest
             ' height, weight and BMI, and column 13 holds the weight change.
@@ -283,6 +286,10 @@ Partial Public Class fmDaisy
             pbReport.Visible = False
 
             MsgBox("Report stored as " & DestFile, MsgBoxStyle.Information, "Report Generated")
+            Catch ex As Exception
+                If ExcSht IsNot Nothing Then ExcSht.DisplayAlerts = False : ExcSht.Quit()
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Report Generation")
+            End Try
 
             Me.Cursor = Cursors.Arrow
 

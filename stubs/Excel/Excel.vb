@@ -5,7 +5,16 @@
 <System.Runtime.InteropServices.ProgId("Excel.Application")>
 Public Class Application
     Public DisplayAlerts As Boolean = True
-    Public ReadOnly Property Workbooks As New Workbooks
+    Private ReadOnly books As New Workbooks
+    Private quitted As Boolean
+
+    ''' <summary>Once the application has quit it takes no more calls.</summary>
+    Public ReadOnly Property Workbooks As Workbooks
+        Get
+            If quitted Then Throw New InvalidOperationException("Excel has quit")
+            Return books
+        End Get
+    End Property
 
     ''' <summary>The sheets of the active workbook, the last one opened that is still open.</summary>
     Public ReadOnly Property Worksheets(ByVal index As Object) As Worksheet
@@ -14,9 +23,10 @@ Public Class Application
         End Get
     End Property
 
-    ''' <summary>Closes every workbook without saving; the object stays usable.</summary>
+    ''' <summary>Closes every workbook without saving and ends the application.</summary>
     Public Sub Quit()
         Workbooks.Close()
+        quitted = True
     End Sub
 End Class
 

@@ -45,7 +45,8 @@ Public Class ReportTests
         Return IO.Directory.GetFiles(Folder, "*Report " & DateString & ".xls").Select(Function(p) IO.Path.GetFileName(p)).ToArray()
     End Function
 
-    ''' <summary>S1 reads twice (first and latest), S2 once in the first row, S3 has no particulars.</summary>
+    ''' <summary>S1 reads twice (first and latest) and has a birthday tomorrow, S2 reads once in the
+    ''' first row, S3 has no particulars, S5 no department.</summary>
     Private Shared Function Start(ByVal who As Boolean) As Daisy.fmDaisy
         For Each p In IO.Directory.GetFiles(Folder, "*Report*.xls")
             IO.File.Delete(p)
@@ -54,8 +55,9 @@ Public Class ReportTests
                     New Object() {"S1", 1.6, 70.0, 27.3, "Overweight", "47.4 - 64", -6.0, #1/6/2026#},
                     New Object() {"S3", 1.5, 40.0, 17.8, "Underweight", "41.6 - 56.3", 1.6, #1/7/2026#},
                     New Object() {"S1", 1.6, 72.0, 28.1, "Overweight", "47.4 - 64", -8.0, #2/6/2026#})
-        Fill("Personal Particulars", New Object() {"ENG", "S1", "Ann Tan", #3/1/1990#},
+        Fill("Personal Particulars", New Object() {"ENG", "S1", "Ann Tan", Now.Date.AddDays(1).AddYears(-36)},
                                      New Object() {"HR", "S4", "Cal Lim", #4/1/1980#},
+                                     New Object() {Nothing, "S5", "Dee Ng", #6/1/1992#},
                                      New Object() {"ENG", "S2", "Bob Ong", #5/1/1985#})
         Daisy.My.Settings.PortName = 0
         Daisy.My.Settings.OrgName = "Acme"
@@ -78,7 +80,7 @@ Public Class ReportTests
         Dim chart = Sheet("S1 Report " & DateString & ".xls", "ChartTable")
         Assert.Equal({#1/6/2026#.ToOADate(), #2/6/2026#.ToOADate(), 70.0, 72.0}, {Cell(chart, 1, 1), Cell(chart, 1, 2), Cell(chart, 2, 1), Cell(chart, 2, 2)})
         Dim rpt = Sheet("S1 Report " & DateString & ".xls", "Report")
-        Assert.Equal({"Ann Tan", "ENG", "S1", CDbl(Now.Year - 1990)}, {Cell(rpt, 1, 2), Cell(rpt, 2, 2), Cell(rpt, 3, 2), Cell(rpt, 4, 2)})
+        Assert.Equal({"Ann Tan", "ENG", "S1", 35.0}, {Cell(rpt, 1, 2), Cell(rpt, 2, 2), Cell(rpt, 3, 2), Cell(rpt, 4, 2)})
         Assert.Equal({"1.60m", "1.60m", "72.0kg", "70.0kg", "28.10", "27.30"}, {Cell(rpt, 6, 2), Cell(rpt, 6, 4), Cell(rpt, 7, 2), Cell(rpt, 7, 4), Cell(rpt, 8, 2), Cell(rpt, 8, 4)})
         Assert.Equal({"1.60m", "72.0kg", "28.10", "1.60m", "70.0kg", "27.30"}, {Cell(rpt, 10, 2), Cell(rpt, 11, 2), Cell(rpt, 12, 2), Cell(rpt, 10, 4), Cell(rpt, 11, 4), Cell(rpt, 12, 4)})
         Assert.Equal({status, range, target, "2.0kg", "0.80"}, {Cell(rpt, 14, 2), Cell(rpt, 15, 2), Cell(rpt, 16, 2), Cell(rpt, 17, 2), Cell(rpt, 18, 2)})
@@ -93,6 +95,23 @@ Public Class ReportTests
         Raise(f.bnIndividual, "OnClick")
         Raise(f.bnDept, "OnClick")
         Assert.Empty(Reports())
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ReportsThatFailSayWhy()
+        Dim f = Start(True)
+        Dim template = IO.Path.Combine(Folder, "Templates", "Full Report.xls")
+        IO.File.Move(template, template & ".x")
+        Try
+            Dim seen = Answer("s9")
+            Raise(f.bnIndividual, "OnClick")
+            Raise(f.bnFull, "OnClick")
+            Raise(f.bnDept, "OnClick")
+            Assert.Equal(Enumerable.Repeat("Report Generation", 5), seen)
+        Finally
+            IO.File.Move(template & ".x", template)
+        End Try
         f.Close()
     End Sub
 
