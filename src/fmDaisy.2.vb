@@ -95,6 +95,11 @@ Partial Public Class fmDaisy
           End If
         End If
       Else
+        'Handle the reading on the form's thread
+        If InvokeRequired Then
+          BeginInvoke(New System.IO.Ports.SerialDataReceivedEventHandler(AddressOf sp1_DataReceived), sender, e)
+          Exit Sub
+        End If
 
         'Reset display
         'Clear Reading display; but keep target
@@ -222,9 +227,9 @@ Partial Public Class fmDaisy
     My.Settings.WHO = rdWHO.Checked
     IsWHO = rdWHO.Checked 'update as it is not visited automatically
     PortReady = False
-    Call VerifyPort(Integer.Parse(tbComPort.Text))
+    Call VerifyPort(Val(tbComPort.Text))
     If PortReady Then
-      My.Settings.PortName = Integer.Parse(tbComPort.Text)
+      My.Settings.PortName = Val(tbComPort.Text)
       tabCtrl.SelectTab(0)
       sp1.Open()
       pbDisconnect.Visible = False

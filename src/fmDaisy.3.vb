@@ -10,8 +10,7 @@ Partial Public Class fmDaisy
                                  ByVal strrange As String)
         Dim i As Integer, intRow As Integer
         Dim wk As Object
-        ' Any failure drops the record without a message, and the workbook stays open if Close is
-        ' not reached.
+        ' On any failure the record is not saved: the workbook is closed and a message says so.
         Try
             objXls.workbooks.open(My.Application.Info.DirectoryPath & "\Full.xls")
 
@@ -45,7 +44,8 @@ Partial Public Class fmDaisy
             objXls.Workbooks.Close
             Exit Sub
         Catch e As Exception
-            ' no UI
+            If objXls IsNot Nothing Then objXls.DisplayAlerts = False : objXls.Workbooks.Close
+            MsgBox("Reading not saved in Full.xls: " & e.Message, MsgBoxStyle.Exclamation, "B1000-M")
         End Try
     End Sub
 
@@ -55,7 +55,7 @@ Partial Public Class fmDaisy
     End Sub
 
     Private Sub bnQuit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bnQuit.Click
-
+        Me.Close()
         End
     End Sub
 
@@ -89,17 +89,19 @@ Partial Public Class fmDaisy
     End Sub
 
     ''' <summary>
-    ''' End skips form cleanup, so the tray icon is disposed first.
+    ''' Close runs the form's cleanup before End; the tray icon is disposed first.
     ''' </summary>
     Private Sub menuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuItem1.Click
         ' dispose the icoDaisy on Exit 
         icoDaisy.Dispose()
+        Me.Close()
         End
 
     End Sub
 
     Private Sub menuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuItem2.Click
         ' restore form from tray icon
+        ShowInTaskbar = True
         Me.Visible = True
         WindowState = FormWindowState.Normal
         icoDaisy.Visible = False

@@ -27,8 +27,11 @@ Public Class ReadingTests
             Assert.True(f.sp1.IsOpen)
             Assert.False(f.pbDisconnect.Visible)
             Dim rows = Sheet("Full.xls", "All").LastRowNum
+            Dim onFormThread As Boolean
+            AddHandler f.lbStatus.TextChanged, Sub() onFormThread = Not f.lbStatus.InvokeRequired
             dev.Send(Record("S9", "70.0", "1.60", "27.3"))
             WaitFor(Function() f.lbStatus.Text <> "")
+            Assert.True(onFormThread)
             Assert.Equal({"S9", "70 kg", "1.6 m", "27.3 kg/m²", "47.4 kg - 64 kg", "-6 kg", "Overweight"}, {f.lbID.Text, f.lbWt.Text, f.lbHt.Text, f.lbBMI.Text, f.lbRange.Text, f.lbTarget.Text, f.lbStatus.Text})
             Dim all = Sheet("Full.xls", "All")
             Assert.Equal(rows + 1, all.LastRowNum)
@@ -39,6 +42,25 @@ Public Class ReadingTests
             f.Close()
             Assert.False(f.sp1.IsOpen)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub AReadingThatCannotBeLoggedSaysSo()
+        Dim full = IO.Path.Combine(Folder, "Full.xls")
+        IO.File.Move(full, full & ".x")
+        Try
+            Using dev As New Device(7)
+                Dim f = Start(7, True)
+                Dim seen = Answer("")
+                dev.Send(Record("S9", "70.0", "1.60", "27.3"))
+                WaitFor(Function() f.lbStatus.Text <> "")
+                Assert.Equal({"B1000-M"}, seen)
+                Assert.Equal("Overweight", f.lbStatus.Text)
+                f.Close()
+            End Using
+        Finally
+            IO.File.Move(full & ".x", full)
+        End Try
     End Sub
 
     <Fact>
@@ -73,7 +95,10 @@ Public Class ReadingTests
             Raise(f.bnSave, "OnClick")
             Assert.Equal(7, Daisy.My.Settings.PortName)
             Assert.True(f.pbDisconnect.Visible)
-            Assert.Equal({"B1000-M", "B1000-M"}, seen)
+            f.tbComPort.Text = ""
+            Raise(f.bnSave, "OnClick")
+            Assert.Equal(7, Daisy.My.Settings.PortName)
+            Assert.Equal(Enumerable.Repeat("B1000-M", 4), seen)
             f.Close()
         End Using
     End Sub
