@@ -100,6 +100,8 @@ Partial Public Class fmDaisy
           BeginInvoke(New System.IO.Ports.SerialDataReceivedEventHandler(AddressOf sp1_DataReceived), sender, e)
           Exit Sub
         End If
+        'An earlier event may have read this event's data already
+        If sp1.BytesToRead = 0 Then Exit Sub
 
         'Reset display
         'Clear Reading display; but keep target

@@ -50,6 +50,15 @@ Namespace Global.System.IO.Ports
             client.GetStream().Write(bytes, 0, bytes.Length)
         End Sub
 
+        ''' <summary>How many characters have arrived and not yet been read.</summary>
+        Public ReadOnly Property BytesToRead As Integer
+            Get
+                SyncLock received
+                    Return received.Length
+                End SyncLock
+            End Get
+        End Property
+
         ''' <summary>What has arrived and not yet been read.</summary>
         Public Function ReadExisting() As String
             SyncLock received

@@ -71,6 +71,7 @@ Public Class ReadingTests
             dev.Send(r.Substring(0, 10))
             Threading.Thread.Sleep(200)
             dev.Send(r.Substring(10))
+            Threading.Thread.Sleep(200)
             WaitFor(Function() f.lbStatus.Text <> "")
             Assert.Equal({"S8", "17.6 kg/m²", "47.4 kg - 58.9 kg", "2.4 kg", "Risk of Nutritional Deficiency"}, {f.lbID.Text, f.lbBMI.Text, f.lbRange.Text, f.lbTarget.Text, f.lbStatus.Text})
             f.Close()
