@@ -1,7 +1,6 @@
 Partial Public Class fmDaisy
   Inherits System.Windows.Forms.Form
 
-#Region "Level"
   Private Sub fmDaisy_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
     Try
       'Close Connections
@@ -253,8 +252,5 @@ Partial Public Class fmDaisy
       End If
     Next
   End Sub
-
-
-#End Region
 
 End Class

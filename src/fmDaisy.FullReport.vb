@@ -3,8 +3,6 @@ Imports System.IO
 Partial Public Class fmDaisy
     Inherits System.Windows.Forms.Form
 
-#Region "Models"
-#Region "Export"
     Private Sub bnFull_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bnFull.Click
         Dim xlApp
         Try
@@ -244,10 +242,5 @@ Partial Public Class fmDaisy
         ' The cursor is restored both after success and after any failure.
         Cursor = Cursors.Arrow
     End Sub
-
-
-#End Region
-
-#End Region
 
 End Class
