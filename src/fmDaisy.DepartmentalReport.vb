@@ -27,8 +27,8 @@ Partial Public Class fmDaisy
             Dim Measure(-1) As Measurement
             Dim i, t, u As Integer
             Dim ExcSht As Object
-            Dim AllTotHt, AllTotWt, AllTotBMI, PrevTotHt, PrevTotWt, PrevTotBMI, targetval, FullTotTarget, PrevTotTarget, FullTotHt, FullTotWt, FullTotBMI As Single
-            Dim ValidData As Boolean
+            Dim MaxHt, MaxWt, MaxBMI, MinHt, MinWt, MinBMI, targetval, MaxChange, MinChange, TotalHt, TotalWt, TotalBMI As Single
+            Dim NextRec As Boolean
             Dim ValidName As Boolean
             Dim IndividualPerson As Personal
             Dim IndividualMeasure As Measurement
@@ -149,20 +149,20 @@ Partial Public Class fmDaisy
 
             For PrevReport = 0 To Measure.Count - 1
 
-                ' ValidData is set when this ID already occurred earlier in Measure, so each
+                ' NextRec is set when this ID already occurred earlier in Measure, so each
                 ' person is written once, at their first reading.
-                ValidData = False
+                NextRec = False
 
                 For u = 0 To PrevReport - 1
 
                     If Measure(u).IDNum = Measure(PrevReport).IDNum Then
-                        ValidData = True
+                        NextRec = True
                         Exit For
                     End If
 
                 Next
 
-                If Not ValidData Then
+                If Not NextRec Then
 
                     ' AllReport counts people written; their row is AllReport + 1 because row 1 of
                     ' "Full Records" is a header.
@@ -236,43 +236,43 @@ Partial Public Class fmDaisy
 
             ' Maximums start at 0 (the weight change's at -1000) and minimums at 1000, so a reading
             ' above 1000 never becomes a minimum.
-            AllTotHt = 0 : PrevTotHt = 1000 : AllTotWt = 0 : PrevTotWt = 1000 : AllTotBMI = 0 : PrevTotBMI = 1000 : FullTotTarget = -1000 : PrevTotTarget = 1000 : FullTotHt = 0 : FullTotWt = 0 : FullTotBMI = 0
+            MaxHt = 0 : MinHt = 1000 : MaxWt = 0 : MinWt = 1000 : MaxBMI = 0 : MinBMI = 1000 : MaxChange = -1000 : MinChange = 1000 : TotalHt = 0 : TotalWt = 0 : TotalBMI = 0
 
             ' Figures are read back from the rows just written: columns 7–9 hold the latest
             ' height, weight and BMI, and column 13 holds the weight change.
             For PrevReport = 1 To AllReport
 
-                FullTotHt = FullTotHt + ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 7).value
-                FullTotWt = FullTotWt + ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 8).value
-                FullTotBMI = FullTotBMI + ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 9).value
+                TotalHt = TotalHt + ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 7).value
+                TotalWt = TotalWt + ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 8).value
+                TotalBMI = TotalBMI + ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 9).value
 
-                If PrevTotHt > ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 7).value Then PrevTotHt = ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 7).value
-                If ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 7).value > AllTotHt Then AllTotHt = ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 7).value
-                If PrevTotWt > ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 8).value Then PrevTotWt = ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 8).value
-                If ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 8).value > AllTotWt Then AllTotWt = ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 8).value
-                If PrevTotBMI > ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 9).value Then PrevTotBMI = ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 9).value
-                If ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 9).value > AllTotBMI Then AllTotBMI = ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 9).value
-                If PrevTotTarget > ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 13).value Then PrevTotTarget = ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 13).value
-                If ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 13).value > FullTotTarget Then FullTotTarget = ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 13).value
+                If MinHt > ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 7).value Then MinHt = ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 7).value
+                If ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 7).value > MaxHt Then MaxHt = ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 7).value
+                If MinWt > ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 8).value Then MinWt = ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 8).value
+                If ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 8).value > MaxWt Then MaxWt = ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 8).value
+                If MinBMI > ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 9).value Then MinBMI = ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 9).value
+                If ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 9).value > MaxBMI Then MaxBMI = ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 9).value
+                If MinChange > ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 13).value Then MinChange = ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 13).value
+                If ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 13).value > MaxChange Then MaxChange = ExcSht.Worksheets("Full Records").Cells(PrevReport + 1, 13).value
 
             Next PrevReport
 
             ' The letters in the format are copied literally. For example, 1.756 shows as "1.76m".
-            ExcSht.Worksheets("Report").Cells(6, 2) = AllTotHt.ToString("0.00m")
-            ExcSht.Worksheets("Report").Cells(6, 4) = PrevTotHt.ToString("0.00m")
-            ExcSht.Worksheets("Report").Cells(6, 6) = Format(FullTotHt / AllReport, "0.00") & "m"
+            ExcSht.Worksheets("Report").Cells(6, 2) = MaxHt.ToString("0.00m")
+            ExcSht.Worksheets("Report").Cells(6, 4) = MinHt.ToString("0.00m")
+            ExcSht.Worksheets("Report").Cells(6, 6) = Format(TotalHt / AllReport, "0.00") & "m"
 
-            ExcSht.Worksheets("Report").Cells(7, 2) = AllTotWt.ToString("0.0kg")
-            ExcSht.Worksheets("Report").Cells(7, 4) = PrevTotWt.ToString("0.0kg")
-            ExcSht.Worksheets("Report").Cells(7, 6) = Format(FullTotWt / AllReport, "0.0") & "kg"
+            ExcSht.Worksheets("Report").Cells(7, 2) = MaxWt.ToString("0.0kg")
+            ExcSht.Worksheets("Report").Cells(7, 4) = MinWt.ToString("0.0kg")
+            ExcSht.Worksheets("Report").Cells(7, 6) = Format(TotalWt / AllReport, "0.0") & "kg"
 
-            ExcSht.Worksheets("Report").Cells(8, 2) = AllTotBMI.ToString("0.00")
-            ExcSht.Worksheets("Report").Cells(8, 4) = PrevTotBMI.ToString("0.00")
-            ExcSht.Worksheets("Report").Cells(8, 6) = Format(FullTotBMI / AllReport, "0.00")
+            ExcSht.Worksheets("Report").Cells(8, 2) = MaxBMI.ToString("0.00")
+            ExcSht.Worksheets("Report").Cells(8, 4) = MinBMI.ToString("0.00")
+            ExcSht.Worksheets("Report").Cells(8, 6) = Format(TotalBMI / AllReport, "0.00")
 
             ' Row 10 holds the largest weight change and row 11 the smallest.
-            ExcSht.Worksheets("Report").Cells(10, 2) = FullTotTarget.ToString("0.0kg")
-            ExcSht.Worksheets("Report").Cells(11, 2) = PrevTotTarget.ToString("0.0kg")
+            ExcSht.Worksheets("Report").Cells(10, 2) = MaxChange.ToString("0.0kg")
+            ExcSht.Worksheets("Report").Cells(11, 2) = MinChange.ToString("0.0kg")
 
 
             ' Saves into DestFile; the working copy PrevFile is removed afterwards.

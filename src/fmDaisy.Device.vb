@@ -76,8 +76,8 @@ Partial Public Class fmDaisy
     Dim sngWt As Single
     Dim sngTarget As Single
     Dim sngBMI As Single
-    Dim sngHeifer As Single
-    Dim sngBull As Single
+    Dim sngLowWt As Single
+    Dim sngHighWt As Single
     Dim strID As String
     Dim strStatus As String
     Dim strRange As String
@@ -127,7 +127,7 @@ Partial Public Class fmDaisy
           strRange = String.Empty
 
           'Extract Info
-          Call GetInfo(strRecord, strID, sngHt, sngWt, sngBMI, sngHeifer, sngBull, strStatus, strRange, sngTarget)
+          Call GetInfo(strRecord, strID, sngHt, sngWt, sngBMI, sngLowWt, sngHighWt, strStatus, strRange, sngTarget)
 
           'Update Excel link
           Call UpdateExcel(strID, sngHt, sngWt, sngBMI, strStatus, sngTarget, strRange)

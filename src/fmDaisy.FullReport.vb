@@ -24,8 +24,8 @@ Partial Public Class fmDaisy
             Dim UserTarget As Single
 
             Dim TotalHt As Single, TotalWt As Single, TotalBMI As Single
-            Dim MaxCalorie As Single, MaxStatus As Single, MaxRange As Single, MaxTarget As Single
-            Dim MinCalorie As Single, MinStatus As Single, MinRange As Single, MinTarget As Single
+            Dim MinHt As Single, MinWt As Single, MinBMI As Single, MinChange As Single
+            Dim MaxHt As Single, MaxWt As Single, MaxBMI As Single, MaxChange As Single
 
             Dim NextRec As Boolean
             Cursor = Cursors.WaitCursor
@@ -175,54 +175,54 @@ Partial Public Class fmDaisy
             If RecCounter = 0 Then Throw New Exception("No readings in Full.xls")
 
             'Summary       
-            MinCalorie = 0
-            ' Each Max value starts at 1000 and is lowered to the smallest value seen. Each Min
+            MaxHt = 0
+            ' Each Min value starts at 1000 and is lowered to the smallest value seen. Each Max
             ' value starts at 0 (the weight change's at -1000) and is raised to the largest value
-            ' seen. A Max result can never go above 1000.
-            MaxCalorie = 1000
-            MinStatus = 0
-            MaxStatus = 1000
-            MinRange = 0
-            MaxRange = 1000
-            MinTarget = -1000
-            MaxTarget = 1000
+            ' seen. A Min result can never go above 1000.
+            MinHt = 1000
+            MaxWt = 0
+            MinWt = 1000
+            MaxBMI = 0
+            MinBMI = 1000
+            MaxChange = -1000
+            MinChange = 1000
 
-            TotalBMI = 0
             TotalHt = 0
             TotalWt = 0
+            TotalBMI = 0
 
             ' Totals and extremes are read back from the sheet just written: columns 7-9 and 13
             ' hold the latest values and the weight change.
             For i = 1 To RecCounter
-                TotalBMI += xlApp.Worksheets("Full Records").Cells(i + 1, 7).value
-                TotalHt += xlApp.Worksheets("Full Records").Cells(i + 1, 8).value
-                TotalWt += xlApp.Worksheets("Full Records").Cells(i + 1, 9).value
+                TotalHt += xlApp.Worksheets("Full Records").Cells(i + 1, 7).value
+                TotalWt += xlApp.Worksheets("Full Records").Cells(i + 1, 8).value
+                TotalBMI += xlApp.Worksheets("Full Records").Cells(i + 1, 9).value
 
-                If MaxCalorie > xlApp.Worksheets("Full Records").Cells(i + 1, 7).value Then MaxCalorie = xlApp.Worksheets("Full Records").Cells(i + 1, 7).value
-                If xlApp.Worksheets("Full Records").Cells(i + 1, 7).value > MinCalorie Then MinCalorie = xlApp.Worksheets("Full Records").Cells(i + 1, 7).value
+                If MinHt > xlApp.Worksheets("Full Records").Cells(i + 1, 7).value Then MinHt = xlApp.Worksheets("Full Records").Cells(i + 1, 7).value
+                If xlApp.Worksheets("Full Records").Cells(i + 1, 7).value > MaxHt Then MaxHt = xlApp.Worksheets("Full Records").Cells(i + 1, 7).value
 
-                If MaxStatus > xlApp.Worksheets("Full Records").Cells(i + 1, 8).value Then MaxStatus = xlApp.Worksheets("Full Records").Cells(i + 1, 8).value
-                If xlApp.Worksheets("Full Records").Cells(i + 1, 8).value > MinStatus Then MinStatus = xlApp.Worksheets("Full Records").Cells(i + 1, 8).value
+                If MinWt > xlApp.Worksheets("Full Records").Cells(i + 1, 8).value Then MinWt = xlApp.Worksheets("Full Records").Cells(i + 1, 8).value
+                If xlApp.Worksheets("Full Records").Cells(i + 1, 8).value > MaxWt Then MaxWt = xlApp.Worksheets("Full Records").Cells(i + 1, 8).value
 
-                If MaxRange > xlApp.Worksheets("Full Records").Cells(i + 1, 9).value Then MaxRange = xlApp.Worksheets("Full Records").Cells(i + 1, 9).value
-                If xlApp.Worksheets("Full Records").Cells(i + 1, 9).value > MinRange Then MinRange = xlApp.Worksheets("Full Records").Cells(i + 1, 9).value
+                If MinBMI > xlApp.Worksheets("Full Records").Cells(i + 1, 9).value Then MinBMI = xlApp.Worksheets("Full Records").Cells(i + 1, 9).value
+                If xlApp.Worksheets("Full Records").Cells(i + 1, 9).value > MaxBMI Then MaxBMI = xlApp.Worksheets("Full Records").Cells(i + 1, 9).value
 
-                If MaxTarget > xlApp.Worksheets("Full Records").Cells(i + 1, 13).value Then MaxTarget = xlApp.Worksheets("Full Records").Cells(i + 1, 13).value
-                If xlApp.Worksheets("Full Records").Cells(i + 1, 13).value > MinTarget Then MinTarget = xlApp.Worksheets("Full Records").Cells(i + 1, 13).value
+                If MinChange > xlApp.Worksheets("Full Records").Cells(i + 1, 13).value Then MinChange = xlApp.Worksheets("Full Records").Cells(i + 1, 13).value
+                If xlApp.Worksheets("Full Records").Cells(i + 1, 13).value > MaxChange Then MaxChange = xlApp.Worksheets("Full Records").Cells(i + 1, 13).value
 
             Next i
 
-            xlApp.Worksheets("Report").Cells(6, 2).Value = MinCalorie.ToString("0.00m")
-            xlApp.Worksheets("Report").Cells(6, 4).Value = MaxCalorie.ToString("0.00m")
-            xlApp.Worksheets("Report").Cells(6, 6).Value = Format(TotalBMI / RecCounter, "0.00") & "m"
-            xlApp.Worksheets("Report").Cells(7, 2).Value = MinStatus.ToString("0.0kg")
-            xlApp.Worksheets("Report").Cells(7, 4).Value = MaxStatus.ToString("0.0kg")
-            xlApp.Worksheets("Report").Cells(7, 6).Value = Format(TotalHt / RecCounter, "0.0") & "kg"
-            xlApp.Worksheets("Report").Cells(8, 2).Value = MinRange.ToString("0.00")
-            xlApp.Worksheets("Report").Cells(8, 4).Value = MaxRange.ToString("0.00")
-            xlApp.Worksheets("Report").Cells(8, 6).Value = Format(TotalWt / RecCounter, "0.00")
-            xlApp.Worksheets("Report").Cells(10, 2).Value = MinTarget.ToString("0.00kg")
-            xlApp.Worksheets("Report").Cells(11, 2).Value = MaxTarget.ToString("0.00kg")
+            xlApp.Worksheets("Report").Cells(6, 2).Value = MaxHt.ToString("0.00m")
+            xlApp.Worksheets("Report").Cells(6, 4).Value = MinHt.ToString("0.00m")
+            xlApp.Worksheets("Report").Cells(6, 6).Value = Format(TotalHt / RecCounter, "0.00") & "m"
+            xlApp.Worksheets("Report").Cells(7, 2).Value = MaxWt.ToString("0.0kg")
+            xlApp.Worksheets("Report").Cells(7, 4).Value = MinWt.ToString("0.0kg")
+            xlApp.Worksheets("Report").Cells(7, 6).Value = Format(TotalWt / RecCounter, "0.0") & "kg"
+            xlApp.Worksheets("Report").Cells(8, 2).Value = MaxBMI.ToString("0.00")
+            xlApp.Worksheets("Report").Cells(8, 4).Value = MinBMI.ToString("0.00")
+            xlApp.Worksheets("Report").Cells(8, 6).Value = Format(TotalBMI / RecCounter, "0.00")
+            xlApp.Worksheets("Report").Cells(10, 2).Value = MaxChange.ToString("0.00kg")
+            xlApp.Worksheets("Report").Cells(11, 2).Value = MinChange.ToString("0.00kg")
 
             ' The working copy was closed earlier, so Workbooks(1) here is the report.
             xlApp.Workbooks(1).Save()
