@@ -189,7 +189,7 @@ Partial Public Class fmDaisy
         'Target: Singapore
         LowWt = CSng(FormatNumber(18.5 * sngHt * sngHt, 1))
         HighWt = CSng(FormatNumber(23.0F * sngHt * sngHt, 1))
-        strRange = FormatNumber(LowWt, 1).ToString & " kg - " & FormatNumber(HighWt, 1).ToString & " kg"
+        strRange = FormatNumber(LowWt, 1) & " kg - " & FormatNumber(HighWt, 1) & " kg"
         Select Case sngBMI
           Case Is < 18.5
             strStatus = "Risk of Nutritional Deficiency"
@@ -231,12 +231,12 @@ Partial Public Class fmDaisy
     Call VerifyPort(Val(tbComPort.Text))
     If PortReady Then
       My.Settings.PortName = Val(tbComPort.Text)
-      tabCtrl.SelectTab(0)
+      tabCtrl.SelectTab(tabMeasurement)
       sp1.Open()
       pbDisconnect.Visible = False
     End If
     My.Settings.Save()
-    tabCtrl.SelectTab(0)
+    tabCtrl.SelectTab(tabMeasurement)
   End Sub
 
   Private Sub bnDetect_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles bnDetect.Click

@@ -114,9 +114,9 @@ Partial Public Class fmDaisy
                 excel2.Worksheets("Report").Cells(10, 2) = lastHeight.ToString("0.00m")
                 excel2.Worksheets("Report").Cells(11, 2) = lastWeight.ToString("0.0kg")
                 excel2.Worksheets("Report").Cells(12, 2) = bmi.ToString("0.00")
-                excel2.Worksheets("Report").Cells(10, 4) = FormatNumber(excel2.Worksheets("Data").Cells(2, 2).value, 2).ToString & "m"
-                excel2.Worksheets("Report").Cells(11, 4) = FormatNumber(excel2.Worksheets("Data").Cells(2, 3).value, 1).ToString & "kg"
-                excel2.Worksheets("Report").Cells(12, 4) = FormatNumber(excel2.Worksheets("Data").Cells(2, 4).value, 2).ToString
+                excel2.Worksheets("Report").Cells(10, 4) = FormatNumber(excel2.Worksheets("Data").Cells(2, 2).value, 2) & "m"
+                excel2.Worksheets("Report").Cells(11, 4) = FormatNumber(excel2.Worksheets("Data").Cells(2, 3).value, 1) & "kg"
+                excel2.Worksheets("Report").Cells(12, 4) = FormatNumber(excel2.Worksheets("Data").Cells(2, 4).value, 2)
                 ' IsWHO selects the cut-offs 18.5/25/30; otherwise 18.5/23/27.5 are used.
                 If IsWHO = True Then
                     If bmi < 18.5 Then

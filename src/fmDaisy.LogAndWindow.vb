@@ -8,7 +8,7 @@ Partial Public Class fmDaisy
                                  ByVal strStatus As String, _
                                  ByVal sngTarget As Single, _
                                  ByVal strrange As String)
-        Dim i As Integer, intRow As Integer
+        Dim intRow As Integer
         Dim wk As Object
         ' On any failure the record is not saved: the workbook is closed and a message says so.
         Try
@@ -16,22 +16,20 @@ Partial Public Class fmDaisy
 
             ' New row is the used-range row count plus one, e.g. 5 used rows puts this record in
             ' row 6.
-            i = objXls.worksheets(1).usedrange.rows.count
+            intRow = objXls.worksheets(1).usedrange.rows.count + 1
 
-            intRow = i + 1   ' update new row
-
-            objXls.worksheets(1).cells((intRow), 1) = strID
-            objXls.worksheets(1).cells((intRow), 2) = sngHt
-            objXls.worksheets(1).cells((intRow), 3) = sngWt
-            objXls.worksheets(1).cells((intRow), 4) = sngBMI
-            objXls.worksheets(1).cells((intRow), 5) = strStatus
-            objXls.worksheets(1).cells((intRow), 6) = Replace(strrange, " kg", "")
+            objXls.worksheets(1).cells(intRow, 1) = strID
+            objXls.worksheets(1).cells(intRow, 2) = sngHt
+            objXls.worksheets(1).cells(intRow, 3) = sngWt
+            objXls.worksheets(1).cells(intRow, 4) = sngBMI
+            objXls.worksheets(1).cells(intRow, 5) = strStatus
+            objXls.worksheets(1).cells(intRow, 6) = Replace(strrange, " kg", "")
             ' Zero means no target, so column 7 stays empty.
             If sngTarget <> 0 Then
-                objXls.worksheets(1).cells((intRow), 7) = sngTarget
+                objXls.worksheets(1).cells(intRow, 7) = sngTarget
             End If
-            objXls.worksheets(1).cells((intRow), 8) = Now.Date
-            objXls.worksheets(1).cells((intRow), 9) = TimeOfDay
+            objXls.worksheets(1).cells(intRow, 8) = Now.Date
+            objXls.worksheets(1).cells(intRow, 9) = TimeOfDay
 
             ' Turning off alerts keeps Save from waiting on an Excel prompt.
             objXls.DisplayAlerts = False
@@ -50,7 +48,7 @@ Partial Public Class fmDaisy
     End Sub
 
     Private Sub bnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bnCancel.Click
-        tabCtrl.SelectTab(0)
+        tabCtrl.SelectTab(tabMeasurement)
 
     End Sub
 
